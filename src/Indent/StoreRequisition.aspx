@@ -1,5 +1,5 @@
 <%@ Page Language="VB" MasterPageFile="~/Indent/IndentHome.master" AutoEventWireup="false"
-    CodeFile="StoreRequisition.aspx.vb" Inherits="Indent_StoreRequistion" EnableEventValidation="false" %>
+    CodeBehind="StoreRequisition.aspx.vb" Inherits="Indent_StoreRequistion" EnableEventValidation="false" %>
 
 <%@ Register Src="~/UIComponents/ToolBar.ascx" TagName="ToolBar" TagPrefix="Toolbar" %>
 <%@ Register Src="~/UIComponents/Alerts.ascx" TagName="Alerts" TagPrefix="Alert" %>
@@ -151,7 +151,7 @@
                 <div id="PendingStatusBar" runat="server" style="width: 100%; display: none">
                     <div class="Legend LGShadow">
                         <input type="radio" name="radsearch" id="RdpendingAll" class="radclass"
-                            style="vertical-align: middle; display: none;" checked="checked" runat="server" />
+                            style="vertical-align: middle; display: none;" checked="true" runat="server" />
                         <input type="radio" name="radsearch" id="RdpendingOp"
                             class="radclass" style="vertical-align: middle; display: none;" runat="server" />
                         <input type="radio" name="radsearch" id="RdpendingInhouse"

@@ -6,7 +6,7 @@ Imports System.Data
 Imports System.Configuration
 Imports System.Globalization
 
-Class Indent_StoreRequistion
+Public Class Indent_StoreRequistion
     Inherits System.Web.UI.Page
 
     Private _genFun As New GenFunction

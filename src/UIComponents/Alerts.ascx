@@ -1,0 +1,2 @@
+<%@ Control Language="VB" %>
+<div id="divAlert" style="display: none;"></div>
