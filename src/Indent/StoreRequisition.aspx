@@ -64,11 +64,13 @@
                         <div class="InnerHeight" style="width: auto; box-sizing: border-box; margin-top: 2px;">
                             <asp:Repeater runat="server" ID="RptItemDetails">
                                 <HeaderTemplate>
+                                                    <table style="width: 100%;"><tr><th>
                                                           <label id="lblHead" runat="server">
                                                             Store
                                                         </label> </TD>
                                                         </TH>
                                                         </TR> </TABLE>
+                                                    <table style="width: 100%;">
                                                       
                                 </HeaderTemplate>
                                 <ItemTemplate>

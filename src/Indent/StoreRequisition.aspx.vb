@@ -81,12 +81,11 @@ Public Class Indent_StoreRequistion
                 txtFromDate.Value = DateTime.Now.Date.AddDays(-1).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
             End If
 
+            ' Loaded on the first request only: a postback keeps the repeater's rows, so that the
+            ' edit image raises "EditRow", and each button handler binds the list itself.
+            LoadStoreReqPendingList(Request.QueryString("Type"))
         End If
 
-        ' This runs on postbacks too, before any button handler. A handler that binds the repeater
-        ' afterwards replaces this result.
-        LoadStoreReqPendingList(Request.QueryString("Type"))
-        
 
         ' Registered on every request, postbacks included.
         _genFun.RunScript(Me, "DrawPicker();", False)
@@ -134,7 +133,6 @@ Public Class Indent_StoreRequistion
 
                                 RptItemDetails.DataSource = dtTemp.Select("", strSort)
                                 RptItemDetails.DataBind()
-                                Exit Sub
                             Else
                                 RptItemDetails.DataSource = dtTemp.Select("SRD_PRIORITY='Low'", strSort)
                                 RptItemDetails.DataBind()
@@ -298,10 +296,9 @@ Public Class Indent_StoreRequistion
             Case "EditRow"
 
                 ' The row's command argument is handed to the client through hdnView. The script
-                ' then clicks btSave by its rendered client ID, so that ID must match the master
-                ' page's content placeholder naming.
+                ' then clicks btSave by its rendered client ID.
                 hdnView.Value = e.CommandArgument.ToString
-                _genFun.RunScript(Me, " $('#DoctorContentPlaceHolder_btSave').trigger('click');", False)
+                _genFun.RunScript(Me, " $('#" & btSave.ClientID & "').trigger('click');", False)
         End Select
 
     End Sub
