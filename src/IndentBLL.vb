@@ -20,6 +20,31 @@ Public Class IndentBLL
             New NpgsqlParameter("from", NpgsqlTypes.NpgsqlDbType.Date) With {.Value = dtFrom.Date}, New NpgsqlParameter("to", NpgsqlTypes.NpgsqlDbType.Date) With {.Value = dtTo.Date})
     End Function
 
+    ''' <summary>The stores of a type, for the requisition screen.</summary>
+    Public Function GetStores(ByVal strType As String) As DataTable
+        Return GetTable("SELECT st_code AS ""ST_CODE"", psc_desc AS ""PSC_DESC"" FROM store WHERE st_type = @type ORDER BY psc_desc", New NpgsqlParameter("type", strType))
+    End Function
+
+    Public Function GetStoreRequisition(ByVal iSrcSlno As Integer) As DataTable
+        Return GetTable("SELECT sr_no AS ""SR_NO"", st_code AS ""ST_CODE"", srd_priority AS ""SRD_PRIORITY"", src_request AS ""SRC_REQUEST"" " &
+            "FROM store_requisition WHERE src_slno = @slno", New NpgsqlParameter("slno", iSrcSlno))
+    End Function
+
+    ''' <summary>
+    ''' Inserts a pending requisition dated today with a new SR_NO when iSrcSlno is 0, else updates
+    ''' that requisition. An empty strRequest is stored as null.
+    ''' </summary>
+    Public Sub SaveStoreRequisition(ByVal iSrcSlno As Integer, ByVal strStCode As String, ByVal strPriority As String, ByVal strRequest As String, ByVal strUserCode As String, ByVal strHoCode As String, ByVal strOutletCode As String)
+        GetTable(If(iSrcSlno = 0,
+            "INSERT INTO store_requisition (sr_no, srd_date, st_code, src_hocode, ouc_code, src_request, us_code, srd_priority) " &
+            "SELECT COALESCE(MAX(sr_no), 0) + 1, current_date, @st, @ho, @outlet, @request, @user, @priority FROM store_requisition",
+            "UPDATE store_requisition SET st_code = @st, src_request = @request, srd_priority = @priority WHERE src_slno = @slno"),
+            New NpgsqlParameter("slno", iSrcSlno), New NpgsqlParameter("st", strStCode), New NpgsqlParameter("ho", strHoCode),
+            New NpgsqlParameter("outlet", strOutletCode), New NpgsqlParameter("user", strUserCode), New NpgsqlParameter("priority", strPriority),
+            New NpgsqlParameter("request", NpgsqlTypes.NpgsqlDbType.Varchar) With {.Value = If(strRequest = "", CObj(DBNull.Value), strRequest)})
+    End Sub
+
+    ''' <summary>Runs the SQL with its parameters and returns the rows it selects, if any.</summary>
     Private Function GetTable(ByVal sql As String, ByVal ParamArray params() As NpgsqlParameter) As DataTable
         Dim dt As New DataTable
         Using con As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("IndentDB").ConnectionString), cmd As New NpgsqlCommand(sql, con)

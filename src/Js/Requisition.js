@@ -22,3 +22,27 @@ function LoadSummInfo(type, element) {
     $('#hdnFilter').val(type);
     $('#btnLoadSumm').click();
 }
+
+// Opens the requisition screen in a dialog on the tray: the requisition in hdnView, else a new one.
+function OpenRequisition() {
+    var view = $("[name$='hdnView']");
+    var url = 'StoreRequisitionEntry.aspx?Type=' + $('#hidReqType').val() + (view.val() ? '&SrcSlno=' + view.val() : '');
+    view.val('');
+    $('.ui-dialog-content').dialog('close');
+    $('<div><iframe style="width: 100%; height: 100%; border: 0;"></iframe></div>')
+        .dialog({ title: 'Store Requisition', modal: true, width: 600, height: 360, close: function () { $(this).dialog('destroy').remove(); } })
+        .find('iframe').attr('src', url);
+}
+$(document).on('click', "[name$='btSave']", OpenRequisition);
+
+// Opens the clicked row's requisition.
+function getSrcSlno(row) {
+    $("[name$='hdnView']").val($(row).find("[name$='hdnSrcSlno']").val());
+    OpenRequisition();
+}
+
+// Called by the requisition screen after a save: closes it and lists the tray again.
+function RefreshTray() {
+    $('.ui-dialog-content').dialog('close');
+    $("[name$='btnRefresh']").click();
+}
