@@ -16,12 +16,13 @@ Public Class GenFunction
 
     ''' <summary>
     ''' Registers a script that runs when the page loads, after full and partial postbacks alike.
-    ''' bFlag is kept for the callers, which all pass False.
+    ''' bFlag is kept for the callers, which all pass False. A ";" ends each script, as the page
+    ''' joins them in one block.
     ''' </summary>
     Public Sub RunScript(ByVal page As Page, ByVal script As String, ByVal bFlag As Boolean)
         Dim items As IDictionary = HttpContext.Current.Items
         items("RunScriptCount") = CInt(If(items("RunScriptCount"), 0)) + 1
-        ScriptManager.RegisterStartupScript(page, page.GetType(), "RunScript" & items("RunScriptCount"), script, True)
+        ScriptManager.RegisterStartupScript(page, page.GetType(), "RunScript" & items("RunScriptCount"), script & ";", True)
     End Sub
 
     ''' <summary>

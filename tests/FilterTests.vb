@@ -27,6 +27,9 @@ Public Class FilterTests
         Dim site As New Site("T1")
         Dim filtered = Filter(site, "ST", "H")
         Assert.Contains("Low0", site.PostBack(Tray & "ST", filtered, Ctl & "btnRefresh"))
+        Dim badDate = site.PostBack(Tray & "ST", filtered, Ctl & "btnRefresh", New Dictionary(Of String, String) From {{Ctl & "txtFromDate", "1/2"}})
+        Assert.Contains("ShowError('Warning','Error in From date');", badDate)
+        Assert.DoesNotContain("High20", badDate)
     End Sub
 
     <Fact>

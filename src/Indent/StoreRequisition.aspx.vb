@@ -101,12 +101,15 @@ Public Class Indent_StoreRequistion
             If _genFun.ConvertToDate(txtFromDate.Value, strFrDate, "dd/MM/yyyy") = False Then
 
                 _genFun.RunScript(Me, "ShowError('Warning','Error in From date')", False)
+                Exit Sub
             End If
 
             If _genFun.ConvertToDate(txtToDate.Value, strToDate, "dd/MM/yyyy") = False Then
                 _genFun.RunScript(Me, "ShowError('Warning','Error in To date')", False)
+                Exit Sub
             End If
 
+            ' A date that does not parse has returned above and left the list as it was.
             ' The list is queried only when a type is given and the session holds an outlet code.
             ' Otherwise dtTemp stays empty and an empty repeater is bound.
             If (StrType <> "") And Len(Session("IndentOutletCode")) > 0 Then
