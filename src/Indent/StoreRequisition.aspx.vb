@@ -292,8 +292,6 @@ Public Class Indent_StoreRequistion
     End Sub
     Protected Sub RptItemDetails_ItemCommand(ByVal source As Object, ByVal e As RepeaterCommandEventArgs) Handles RptItemDetails.ItemCommand
 
-        Dim _genFun As New GenFunction
-
         Select Case e.CommandName
 
             Case "EditRow"
